@@ -102,19 +102,12 @@ Friend Module Helpers
         Return Rectangle.FromLTRB(left, top, right + 1, bottom + 1)
     End Function
 
-    Friend Function Run(file As String, args As String) As String
-        Using p = Process.Start(New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim text = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return text
-        End Using
-    End Function
-
     ''' <summary>
-    ''' What the clipboard offers, asked by xclip while this process serves it.
+    ''' Runs a command and returns its output, pumping this process's messages meanwhile, so
+    ''' that xclip can ask it for the clipboard.
     ''' </summary>
-    Friend Function ClipboardTargets() As String
-        Using p = Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -t TARGETS -o") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+    Friend Function Run(file As String, args As String) As String
+        Using p = Process.Start(New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
             Dim text = p.StandardOutput.ReadToEndAsync()
             While Not p.HasExited
                 Pump(100)

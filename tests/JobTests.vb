@@ -53,7 +53,7 @@ Public Class JobTests
             Assert.Equal(New Rectangle(70, 33, 101, 101), Outline(f))
             Assert.Contains(Enumerable.Range(0, 239).SelectMany(Function(x) Enumerable.Range(0, 166).Select(Function(y) preview.GetPixel(x, y))),
                             Function(c) c.R > 200 AndAlso c.G < 60 AndAlso c.B < 60)
-            Assert.Contains("PIXMAP", ClipboardTargets())
+            Assert.Contains("PIXMAP", Run("xclip", "-selection clipboard -t TARGETS -o"))
 
             Dim button = Ctl(Of Button)(f, "Button3")
             Assert.Equal("作成完了！", button.Text)
