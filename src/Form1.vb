@@ -372,76 +372,80 @@ Public Class Form1
 
         'ファイルを読み込みでオープン
         FileOpen(kokumin, fname, OpenMode.Input)
+        Try
 
-        While Not EOF(kokumin)
+            While Not EOF(kokumin)
 
-            ReDim Preserve sd(gyo)
+                ReDim Preserve sd(gyo)
 
-            Input(kokumin, sd(gyo).code)
-            Input(kokumin, sd(gyo).title)
-            Input(kokumin, sd(gyo).jigyomei)
-            Input(kokumin, sd(gyo).fukujigyomei)
-            Input(kokumin, sd(gyo).kubun)
-            Input(kokumin, sd(gyo).bango)
-            Input(kokumin, sd(gyo).jyusyo)
-            Input(kokumin, sd(gyo).simei)
-            Input(kokumin, sd(gyo).segyochi)
-            Input(kokumin, sd(gyo).menseki)
-            Input(kokumin, sd(gyo).youshi)
-            Input(kokumin, sd(gyo).syuku)
-            Input(kokumin, sd(gyo).point)
-            Input(kokumin, sd(gyo).xzahyo)
-            Input(kokumin, sd(gyo).yzahyo)
-            Input(kokumin, sd(gyo).heikinx)
-            Input(kokumin, sd(gyo).heikiny)
-            Input(kokumin, sd(gyo).kotei)
-            Input(kokumin, sd(gyo).rosen)
+                Input(kokumin, sd(gyo).code)
+                Input(kokumin, sd(gyo).title)
+                Input(kokumin, sd(gyo).jigyomei)
+                Input(kokumin, sd(gyo).fukujigyomei)
+                Input(kokumin, sd(gyo).kubun)
+                Input(kokumin, sd(gyo).bango)
+                Input(kokumin, sd(gyo).jyusyo)
+                Input(kokumin, sd(gyo).simei)
+                Input(kokumin, sd(gyo).segyochi)
+                Input(kokumin, sd(gyo).menseki)
+                Input(kokumin, sd(gyo).youshi)
+                Input(kokumin, sd(gyo).syuku)
+                Input(kokumin, sd(gyo).point)
+                Input(kokumin, sd(gyo).xzahyo)
+                Input(kokumin, sd(gyo).yzahyo)
+                Input(kokumin, sd(gyo).heikinx)
+                Input(kokumin, sd(gyo).heikiny)
+                Input(kokumin, sd(gyo).kotei)
+                Input(kokumin, sd(gyo).rosen)
 
-            '数値変換
-            sd(gyo).menseki_s = sd(gyo).menseki
-            ' Normalises the area text to two decimals, so "1.5" becomes "1.50".
-            sd(gyo).menseki = sd(gyo).menseki_s.ToString("##0.00")
+                '数値変換
+                sd(gyo).menseki_s = sd(gyo).menseki
+                ' Normalises the area text to two decimals, so "1.5" becomes "1.50".
+                sd(gyo).menseki = sd(gyo).menseki_s.ToString("##0.00")
 
-            ' Rows with an empty syuku keep syuku_s and point_s at 0.
-            If sd(gyo).syuku <> "" Then
-                sd(gyo).syuku_s = sd(gyo).syuku
-                sd(gyo).point_s = sd(gyo).point
-            End If
-            ' Coordinates are kept as rounded thousandths in Integer, so 12.3456 becomes 12346.
-            sd(gyo).xzahyo_s = CSng(sd(gyo).xzahyo) * 1000
-            sd(gyo).yzahyo_s = CSng(sd(gyo).yzahyo) * 1000
-            sd(gyo).heikinx_s = CSng(sd(gyo).heikinx) * 1000
-            sd(gyo).heikiny_s = CSng(sd(gyo).heikiny) * 1000
-            sd(gyo).kotei_s = sd(gyo).kotei
-            ' The absolute per-row value is added before the running total below replaces kotei_s.
-            kotei_abs_total = kotei_abs_total + Math.Abs(sd(gyo).kotei_s)
+                ' Rows with an empty syuku keep syuku_s and point_s at 0.
+                If sd(gyo).syuku <> "" Then
+                    sd(gyo).syuku_s = sd(gyo).syuku
+                    sd(gyo).point_s = sd(gyo).point
+                End If
+                ' Coordinates are kept as rounded thousandths in Integer, so 12.3456 becomes 12346.
+                sd(gyo).xzahyo_s = CSng(sd(gyo).xzahyo) * 1000
+                sd(gyo).yzahyo_s = CSng(sd(gyo).yzahyo) * 1000
+                sd(gyo).heikinx_s = CSng(sd(gyo).heikinx) * 1000
+                sd(gyo).heikiny_s = CSng(sd(gyo).heikiny) * 1000
+                sd(gyo).kotei_s = sd(gyo).kotei
+                ' The absolute per-row value is added before the running total below replaces kotei_s.
+                kotei_abs_total = kotei_abs_total + Math.Abs(sd(gyo).kotei_s)
 
-            ' kotei_s becomes a running total. Row values 2.0, -0.5 and 1.2 give 2.0, 1.5 and 2.7,
-            ' while kotei_abs_total gets 3.7.
-            If gyo > 0 Then
-                sd(gyo).kotei_s = sd(gyo).kotei_s + sd(gyo - 1).kotei_s
-            End If
+                ' kotei_s becomes a running total. Row values 2.0, -0.5 and 1.2 give 2.0, 1.5 and 2.7,
+                ' while kotei_abs_total gets 3.7.
+                If gyo > 0 Then
+                    sd(gyo).kotei_s = sd(gyo).kotei_s + sd(gyo - 1).kotei_s
+                End If
 
-            sd(gyo).kotei = sd(gyo).kotei_s.ToString("##0.0")
+                sd(gyo).kotei = sd(gyo).kotei_s.ToString("##0.0")
 
-            gyo = gyo + 1
+                gyo = gyo + 1
 
-            ' ngyo changes only when at least one record is read.
-            ngyo = gyo
-        End While
-        kk_s = 0
+                ' ngyo changes only when at least one record is read.
+                ngyo = gyo
+            End While
+            kk_s = 0
 
-        ' Shape coefficient: kotei_abs_total over four times the radius of a circle with the site
-        ' area (ha x 10000 / π), truncated, plus 0.5. For 1 ha and a total of 300: r = 56.42, 300
-        ' / 225.68 = 1.329, truncated to 1.32, so kk = 1.82.
-        kk_s = 0.5 + ToRoundDown(kotei_abs_total / (4 * Math.Sqrt((sd(0).menseki_s * 10000 / Math.PI))), 2)
-        kk = kk_s.ToString("##0.00")
+            ' Shape coefficient: kotei_abs_total over four times the radius of a circle with the site
+            ' area (ha x 10000 / π), truncated, plus 0.5. For 1 ha and a total of 300: r = 56.42, 300
+            ' / 225.68 = 1.329, truncated to 1.32, so kk = 1.82.
+            kk_s = 0.5 + ToRoundDown(kotei_abs_total / (4 * Math.Sqrt((sd(0).menseki_s * 10000 / Math.PI))), 2)
+            kk = kk_s.ToString("##0.00")
 
-        ' Resets the total so the next run, which reads the file again, starts from zero.
-        kotei_abs_total = 0
+        Finally
+            ' Resets the total and closes the file, also when a field does not convert, so the
+            ' next run, which reads the file again, starts from zero.
+            kotei_abs_total = 0
 
-        'ファイルをクローズする
-        FileClose(kokumin)
+            'ファイルをクローズする
+            FileClose(kokumin)
+        End Try
 
     End Sub
 
@@ -649,7 +653,10 @@ Public Class Form1
             End If
         Next
         With PictureBox1
+            Dim old_font As Font = .Font
             .Font = New Font("ＭＳ Ｐゴシック", 14) '表示するフォントや大きさ
+            ' The first draw finds the form's font here, which stays.
+            If old_font IsNot Me.Font Then old_font.Dispose()
             g.DrawString("kk= " & kk, .Font, Brushes.Red, 150, 130)
         End With
 

@@ -10,6 +10,12 @@ Public Class RuleTests
             ' 0.5 + ToRoundDown(300 / (4 × √(10000 / π)), 2) = 0.5 + 1.32
             Assert.Contains("   kk=1.82" & vbCrLf, Create(f))
             Assert.Contains("   kk=1.82" & vbCrLf, Create(f))
+
+            ' A field that does not convert stops the read; the next press still starts from zero.
+            File.WriteAllText("/jww/compass.csv", Survey().Replace("25,25,50,R2", "25,25,x,R2"))
+            Assert.Throws(Of InvalidCastException)(Sub() Create(f))
+            File.WriteAllText("/jww/compass.csv", Survey())
+            Assert.Contains("   kk=1.82" & vbCrLf, Create(f))
         End Using
     End Sub
 
