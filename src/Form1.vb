@@ -68,18 +68,16 @@ Public Class Form1
     ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
-        Dim a, b, b1, b2, b_s, b_e, b_up As Integer
-        Dim heisya As Integer
+        Dim a, b, b1 As Integer
         Dim kanso_halt As Integer
         Dim kanso As Integer
-        Dim jigyo_x, jigyo_h, patt, xx, heikin_x, heikin_y, moji_y, moji_h As Integer
-        Dim xx2, moji_x, moji2_y, moji2_h As Integer
+        Dim jigyo_x, jigyo_h, xx, heikin_x, heikin_y, moji_y, moji_h As Integer
+        Dim xx2, moji_x, moji2_y As Integer
         Dim xx3, xx4, xx9, yy9 As Integer
         Dim mwx7, mwy7, mwx8, mwy8 As Integer
         Dim mwx9, mwy9, mwx10, mwy10 As Integer
-        Dim mx, my_y, syuku_moto As Integer
+        Dim mx, my_y As Integer
         Dim syuku_rate As Single
-        Dim hen_x1, hen_x2 As Integer
         Dim userName_ As String
         userName_ = System.Windows.Forms.SystemInformation.UserName
 
@@ -143,10 +141,8 @@ Public Class Form1
         xx9 = xx9 * syuku_rate
         yy9 = yy9 * syuku_rate
 
-        Dim x01, y01, patt2, y_up As Integer
+        Dim y_up As Integer
         Dim x_up As Integer
-        Dim imofst_x2 As Integer
-        Dim imofst_y2 As Integer
 
         Dim cmofst_x As Integer
         Dim cmofst_y As Integer
@@ -430,7 +426,6 @@ Public Class Form1
                 ' ngyo changes only when at least one record is read.
                 ngyo = gyo
             End While
-            kk_s = 0
 
             ' Shape coefficient: kotei_abs_total over four times the radius of a circle with the site
             ' area (ha x 10000 / π), truncated, plus 0.5. For 1 ha and a total of 300: r = 56.42, 300
@@ -456,13 +451,10 @@ Public Class Form1
 
         Dim fname3 As String = "c:\jww\jw_win.jwf"
         Dim kokumin As Integer = FreeFile()
-        Dim gyo As Integer = 0
-
-        Dim a As Integer
         FileOpen(kokumin, fname3, OpenMode.Output)
 
         Print(kokumin, "S_COMM_0 = 00 35 A3 1 1 100 0 0 0" & vbCrLf)
-        Print(kokumin, "LAYSCALE = " & sd(gyo).syuku_s & vbCrLf)
+        Print(kokumin, "LAYSCALE = " & sd(0).syuku_s & vbCrLf)
         Print(kokumin, "MHEN = -1 " & Chr(34) & "$<ＭＳ 明朝>" & vbCrLf)
         Print(kokumin, "PCOLLOR_1 =   0  255  255    2     0.3" & vbCrLf)
         Print(kokumin, "PCOLLOR_2 =   0  255  255    4     0.5" & vbCrLf)
@@ -562,9 +554,6 @@ Public Class Form1
             ' Same 239 x 166 size as the PictureBox and as pbw/pbh below.
             .Image = New Bitmap(239, 166)
         End With
-
-        Dim userName_ As String
-        userName_ = System.Windows.Forms.SystemInformation.UserName
 
     End Sub
 
