@@ -560,10 +560,10 @@ Public Class Form1
     Private Sub PictureBox1_Draw()
 
         Dim b_up As Integer
-        Dim heisya As Integer
-        Dim suii As Integer
-        Dim jigyo_y As Integer
-        Dim syoku_rate As Single
+        Dim shrink As Integer
+        Dim auto_fit As Integer
+        Dim outside As Integer
+        Dim syuku_rate As Single
         Dim scale_rate As Single
 
         Dim x_up As Integer
@@ -571,7 +571,7 @@ Public Class Form1
 
         ReDim Preserve sd(ngyo)
         b_up = 0
-        heisya = 1
+        shrink = 1
 
         Dim pbw As Integer = 239
         Dim pbh As Integer = 166
@@ -582,15 +582,15 @@ Public Class Form1
         '背景
         g.Clear(Color.White)
 
-        syoku_rate = sd(b_up).syuku_s / 1000
+        syuku_rate = sd(b_up).syuku_s / 1000
         scale_rate = 1 / sd(b_up).syuku_s
         Dim old_xx_s As Integer
         Dim old_yy_s As Integer
 
         ' Places the average point at the centre of the bitmap: 119500 x rate / syuku is 119.5 px,
         ' and 83000 gives 83 px. The y term is negated because screen y grows downward.
-        old_xx_s = 119500 * syoku_rate - sd(b_up).heikinx_s
-        old_yy_s = -(83000 * syoku_rate + sd(b_up).heikiny_s)
+        old_xx_s = 119500 * syuku_rate - sd(b_up).heikinx_s
+        old_yy_s = -(83000 * syuku_rate + sd(b_up).heikiny_s)
 
         For b_up = 0 To ngyo - 1
             ' Every syuku thousandths make one pixel, so at S = 1/500 a 2000 pan step moves 4 px.
@@ -601,28 +601,28 @@ Public Class Form1
         x_up = (x_up + old_xx_s + imofst_x) * scale_rate
         y_up = -(y_up + old_yy_s + imofst_y) * scale_rate
 
-        suii = 0
+        auto_fit = 0
 
         '図面の位置が範囲外に出る時は縮尺を小さくする
 
-        If suii Then
-            While heisya
-                jigyo_y = 0
+        If auto_fit Then
+            While shrink
+                outside = 0
                 For b_up = 0 To ngyo - 1
                     If sd(b_up).xzahyo_s2 < 0 Or sd(b_up).xzahyo_s2 > pbw Then
-                        jigyo_y = jigyo_y + 1
+                        outside = outside + 1
                     End If
 
                     If sd(b_up).yzahyo_s2 < 0 Or sd(b_up).yzahyo_s2 > pbh Then
-                        jigyo_y = jigyo_y + 1
+                        outside = outside + 1
                     End If
                 Next
-                If jigyo_y > 0 Then
-                    heisya = 1
+                If outside > 0 Then
+                    shrink = 1
                 Else
-                    heisya = 0
+                    shrink = 0
                 End If
-                If heisya = 1 Then
+                If shrink = 1 Then
                     scale_rate = scale_rate * 0.9
                     For b_up = 0 To ngyo - 1
                         sd(b_up).xzahyo_s2 = (sd(b_up).xzahyo_s + old_xx_s + imofst_x) * scale_rate
