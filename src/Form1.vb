@@ -69,10 +69,10 @@ Public Class Form1
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         Dim a, b, b1 As Integer
-        Dim kanso_halt As Integer
-        Dim kanso As Integer
-        Dim jigyo_x, jigyo_h, xx, heikin_x, heikin_y, moji_y, moji_h As Integer
-        Dim xx2, moji_x, moji2_y As Integer
+        Dim sokuten_r As Integer
+        Dim hoi_r As Integer
+        Dim jigyo_y, jigyo_h, xx, waku_x, waku_y, moji_y, moji_h As Integer
+        Dim xx2, moji_x, jigyo_x As Integer
         Dim xx3, xx4, xx9, yy9 As Integer
         Dim mwx7, mwy7, mwx8, mwy8 As Integer
         Dim mwx9, mwy9, mwx10, mwy10 As Integer
@@ -88,46 +88,46 @@ Public Class Form1
 
         a = 0
         b = 200000
-        heikin_x = 180000
-        heikin_y = 267000
+        waku_x = 180000
+        waku_y = 267000
         xx = 380000
         xx2 = 267000
         moji_x = -15000
         moji_y = -10000
         moji_h = 10000
-        moji2_y = 10000
-        jigyo_x = 250000
+        jigyo_x = 10000
+        jigyo_y = 250000
         jigyo_h = 5000
         xx3 = 150000
         xx4 = 237000
-        kanso = 12000
+        hoi_r = 12000
         mwx7 = 150000 : mwy7 = 249000
         mwx8 = 145000 : mwy8 = 226500
         mwx9 = 150000 : mwy9 = 231500
         mwx10 = 155000 : mwy10 = 226500
         mx = 148800 : my_y = 250000
         xx9 = 141800 : yy9 = 217500
-        kanso_halt = 1500
+        sokuten_r = 1500
 
         ' Sheet constants are laid out for a scale of 1000 and stretched by syuku/1000. At S =
         ' 1/500 the portrait frame 180000 x 267000 becomes 90000 x 133500. Row 0 must carry syuku,
         ' or every value becomes 0.
         syuku_rate = sd(a).syuku_s / 1000
-        heikin_x = heikin_x * syuku_rate
-        heikin_y = heikin_y * syuku_rate
+        waku_x = waku_x * syuku_rate
+        waku_y = waku_y * syuku_rate
         xx = xx * syuku_rate
         xx2 = xx2 * syuku_rate
-        moji2_y = moji2_y * syuku_rate
         jigyo_x = jigyo_x * syuku_rate
+        jigyo_y = jigyo_y * syuku_rate
         jigyo_h = jigyo_h * syuku_rate
-        kanso_halt = kanso_halt * syuku_rate
+        sokuten_r = sokuten_r * syuku_rate
 
         moji_x = moji_x * syuku_rate
         moji_y = moji_y * syuku_rate
         moji_h = moji_h * syuku_rate
         xx3 = xx3 * syuku_rate
         xx4 = xx4 * syuku_rate
-        kanso = kanso * syuku_rate
+        hoi_r = hoi_r * syuku_rate
         mwx7 = mwx7 * syuku_rate
         mwy7 = mwy7 * syuku_rate
         mwx8 = mwx8 * syuku_rate
@@ -201,10 +201,10 @@ Public Class Form1
             '   外枠
             '
             If sd(0).youshi = "Ａ４縦" Then
-                Print(kokumin, "0 0 0 " & heikin_y & vbCrLf)
-                Print(kokumin, "0 " & heikin_y & " " & heikin_x & " " & heikin_y & vbCrLf)
-                Print(kokumin, heikin_x & " " & heikin_y & " " & heikin_x & " 0" & vbCrLf)
-                Print(kokumin, heikin_x & " 0 0 0" & vbCrLf)
+                Print(kokumin, "0 0 0 " & waku_y & vbCrLf)
+                Print(kokumin, "0 " & waku_y & " " & waku_x & " " & waku_y & vbCrLf)
+                Print(kokumin, waku_x & " " & waku_y & " " & waku_x & " 0" & vbCrLf)
+                Print(kokumin, waku_x & " 0 0 0" & vbCrLf)
             Else
                 Print(kokumin, "0 0 0 " & xx2 & vbCrLf)
                 Print(kokumin, "0 " & xx2 & " " & xx & " " & xx2 & vbCrLf)
@@ -221,7 +221,7 @@ Public Class Form1
             '
             '   方位記号の円
             '
-            Print(kokumin, "ci " & xx3 & " " & xx4 & " " & kanso & vbCrLf)
+            Print(kokumin, "ci " & xx3 & " " & xx4 & " " & hoi_r & vbCrLf)
 
             Print(kokumin, "lc9" & vbCrLf)
             Print(kokumin, moji_x & " " & moji_y & " " & moji_x & " " & moji_y + moji_h & vbCrLf)
@@ -274,13 +274,13 @@ Public Class Form1
                 If a > -1 Then
                     Print(kokumin, "ch " & sd(a).xzahyo_s2 + 1000 & " " & sd(a).yzahyo_s2 + 500 & " " & Chr(34) & a + 1 & vbCrLf)
                     If CheckBox3.Checked = False Then
-                        Print(kokumin, "ci " & sd(a).xzahyo_s2 & " " & sd(a).yzahyo_s2 & " " & kanso_halt & vbCrLf)
+                        Print(kokumin, "ci " & sd(a).xzahyo_s2 & " " & sd(a).yzahyo_s2 & " " & sokuten_r & vbCrLf)
                     End If
                 End If
             Next
             Print(kokumin, "ch " & x_up + 1000 & " " & y_up + 500 & " " & Chr(34) & "0" & vbCrLf)
             If CheckBox3.Checked = False Then
-                Print(kokumin, "ci " & x_up & " " & y_up & " " & kanso_halt & vbCrLf)
+                Print(kokumin, "ci " & x_up & " " & y_up & " " & sokuten_r & vbCrLf)
             End If
         End If
         '
@@ -305,38 +305,37 @@ Public Class Form1
             '   事業名
             '
             a = 0
-            ' moji2_y is the x of the text block and jigyo_x is the y of its first line. Each line
-            ' steps down by jigyo_h, so at rate 1 the lines sit at 245000, 240000 and so on down
-            ' to 215000.
-            Print(kokumin, "ch " & moji2_y & " " & jigyo_x - jigyo_h * 1 & " " & Chr(34) & "事　業　名：" & sd(a).jigyomei & vbCrLf)
-            Print(kokumin, "ch " & moji2_y & " " & jigyo_x - jigyo_h * 2 & " " & Chr(34) & "　　　　　　" & sd(a).fukujigyomei & vbCrLf)
+            ' Each line steps down from jigyo_y by jigyo_h, so at rate 1 the lines sit at 245000,
+            ' 240000 and so on down to 215000.
+            Print(kokumin, "ch " & jigyo_x & " " & jigyo_y - jigyo_h * 1 & " " & Chr(34) & "事　業　名：" & sd(a).jigyomei & vbCrLf)
+            Print(kokumin, "ch " & jigyo_x & " " & jigyo_y - jigyo_h * 2 & " " & Chr(34) & "　　　　　　" & sd(a).fukujigyomei & vbCrLf)
             '
             '   番号
             '
-            Print(kokumin, "ch " & moji2_y & " " & jigyo_x - jigyo_h * 3 & " " & Chr(34) & "番　　　号：" & sd(a).bango & vbCrLf)
+            Print(kokumin, "ch " & jigyo_x & " " & jigyo_y - jigyo_h * 3 & " " & Chr(34) & "番　　　号：" & sd(a).bango & vbCrLf)
             '
             '   事業者住所
             '
-            Print(kokumin, "ch " & moji2_y & " " & jigyo_x - jigyo_h * 4 & " " & Chr(34) & "事業者住所：" & sd(a).jyusyo & vbCrLf)
+            Print(kokumin, "ch " & jigyo_x & " " & jigyo_y - jigyo_h * 4 & " " & Chr(34) & "事業者住所：" & sd(a).jyusyo & vbCrLf)
             '
             '   氏名
             '
-            Print(kokumin, "ch " & moji2_y & " " & jigyo_x - jigyo_h * 5 & " " & Chr(34) & "　　　氏名：" & sd(a).simei & vbCrLf)
+            Print(kokumin, "ch " & jigyo_x & " " & jigyo_y - jigyo_h * 5 & " " & Chr(34) & "　　　氏名：" & sd(a).simei & vbCrLf)
             '
             '   施業地
             '
-            Print(kokumin, "ch " & moji2_y & " " & jigyo_x - jigyo_h * 6 & " " & Chr(34) & "事業施業地：" & sd(a).segyochi & vbCrLf)
+            Print(kokumin, "ch " & jigyo_x & " " & jigyo_y - jigyo_h * 6 & " " & Chr(34) & "事業施業地：" & sd(a).segyochi & vbCrLf)
             '
             '   面積
             '
             If CheckBox4.Checked = False Then
                 ' The area line is left out when route labels are on.
-                Print(kokumin, "ch " & moji2_y & " " & jigyo_x - jigyo_h * 7 & " " & Chr(34) & "面　　　積：" & sd(a).menseki & " ha" & vbCrLf)
+                Print(kokumin, "ch " & jigyo_x & " " & jigyo_y - jigyo_h * 7 & " " & Chr(34) & "面　　　積：" & sd(a).menseki & " ha" & vbCrLf)
             End If
 
             ' Factor 51 puts this line below the frame: at rate 1 it sits at 250000 - 255000 =
             ' -5000, under the bottom edge at 0. kk comes from Button1_Click.
-            Print(kokumin, "ch " & moji2_y & " " & jigyo_x - jigyo_h * 51 & " " & Chr(34) & sd(a).code & userName_ & "   kk=" & kk & vbCrLf)
+            Print(kokumin, "ch " & jigyo_x & " " & jigyo_y - jigyo_h * 51 & " " & Chr(34) & sd(a).code & userName_ & "   kk=" & kk & vbCrLf)
 
 
             '北マーク
@@ -348,7 +347,7 @@ Public Class Form1
             'タイトル
             Print(kokumin, "cn5" & vbCrLf)
             ' Factor -1 puts the title one line above the first detail line, at 255000 for rate 1.
-            Print(kokumin, "ch " & moji2_y & " " & jigyo_x - jigyo_h * -1 & " " & Chr(34) & sd(a).title & vbCrLf)
+            Print(kokumin, "ch " & jigyo_x & " " & jigyo_y - jigyo_h * -1 & " " & Chr(34) & sd(a).title & vbCrLf)
         End If
         'ファイルをクローズする
         FileClose(kokumin)
